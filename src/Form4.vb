@@ -433,7 +433,8 @@ Public Class Form4
         For r = 5 To UBound(MyVal)
             With rngPapersheet
                 ' Mapping from tracking columns: B number, C account name, D account number, E
-                ' currency, F type, G deposit balance, J loan balance.
+                ' currency, F type, G deposit balance, H loan account number, I loan currency, J
+                ' loan balance.
                 .Range("e4").Value = MyVal(r, 2)
                 .Range("b5").Value = MyVal(r, 3)
                 .Range("b17").Value = MyVal(r, 3)
@@ -442,11 +443,11 @@ Public Class Form4
                 .Range("E17").Value = MyVal(r, 6)
                 .Range("f17").Value = MyVal(r, 7)
                 .Range("f23").Value = MyVal(r, 10)
-                ' The loan row repeats the account name, number and currency taken from the
-                ' deposit row.
+                ' The loan row repeats the account name from the deposit row; its account number
+                ' and currency come from the loan columns.
                 .Range("B23").Value = .Range("b17").Value
-                .Range("C23").Value = .Range("c17").Value
-                .Range("d23").Value = .Range("d17").Value
+                .Range("C23").Value = MyVal(r, 8)
+                .Range("d23").Value = MyVal(r, 9)
                 ' Copy with a destination brings formats and values in one step. Row heights are
                 ' still set separately below.
                 .Copy(sht.Range("a" & i))

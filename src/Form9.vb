@@ -34,11 +34,11 @@ findout:
             Sht = CheckedListBox1.Items(i)
             WksSource = WbDest.Worksheets(Sht)
             WksDest = WbDest.Worksheets(Destsheetname)
-            ' UsedRange row counts stand in for last rows only when used ranges start at row 1. A
-            ' fresh 合表 counts one row, so a 10-row sheet lands in rows 2-11, and each pass
-            ' re-reads the count so blocks follow on.
-            dataLastRow1 = WksSource.UsedRange.Rows.Count
-            dataLastRow2 = WksDest.UsedRange.Rows.Count
+            ' The last used row is where UsedRange starts plus its row count. A fresh 合表 counts
+            ' row 1, so a 10-row sheet lands in rows 2-11, and each pass re-reads it so blocks
+            ' follow on.
+            dataLastRow1 = WksSource.UsedRange.Row + WksSource.UsedRange.Rows.Count - 1
+            dataLastRow2 = WksDest.UsedRange.Row + WksDest.UsedRange.Rows.Count - 1
             Dim j As Integer
             If CheckedListBox1.GetItemChecked(i) Then
                 WksSource.Rows(1 & ":" & dataLastRow1).COPY

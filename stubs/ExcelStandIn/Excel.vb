@@ -514,7 +514,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property WrapText As Object
             Get
-                Return Xl.Style.Alignment.WrapText
+                Return Xl.FirstCell().Style.Alignment.WrapText
             End Get
             Set(value As Object)
                 Xl.Style.Alignment.WrapText = value
@@ -564,7 +564,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property NumberFormatLocal As Object
             Get
-                Return Xl.Style.NumberFormat.Format
+                Return Xl.FirstCell().Style.NumberFormat.Format
             End Get
             Set(value As Object)
                 Xl.Style.NumberFormat.Format = value
