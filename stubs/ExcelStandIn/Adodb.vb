@@ -38,7 +38,7 @@ Namespace ADODB
             Dim where = Regex.Match(Source, "^\s*SELECT\s+\*\s+FROM\s+\[(.+)\$\]\s+WHERE\s+(\w+)\s*=\s*'((?:[^']|'')*)'\s*$", RegexOptions.IgnoreCase)
             If Not distinct.Success AndAlso Not where.Success Then Throw New NotSupportedException("Statement not supported: " & Source)
             Dim sheet = connection.Book.Worksheet(If(distinct.Success, distinct.Groups(2), where.Groups(1)).Value)
-            Dim last = If(sheet.LastCellUsed()?.Address, sheet.Cell(1, 1).Address)
+            Dim last = If(sheet.RangeUsed()?.RangeAddress.LastAddress, sheet.Cell(1, 1).Address)
             Dim first = If(connection.Header, 2, 1)
             For c = 1 To last.ColumnNumber
                 Dim title = sheet.Cell(1, c).Value
@@ -97,7 +97,7 @@ Namespace ADODB
 
         Default Public ReadOnly Property Item(Index As Object) As Field
             Get
-                Return New Field With {.Value = Current(_names.FindIndex(Function(n) n.Equals(Index, StringComparison.OrdinalIgnoreCase)))}
+                Return New Field With {.Value = Current(_names.FindIndex(Function(n) n.Equals(CStr(Index), StringComparison.OrdinalIgnoreCase)))}
             End Get
         End Property
     End Class
