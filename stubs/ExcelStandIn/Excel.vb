@@ -224,7 +224,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Xl.Visibility = If(value = XlSheetVisibility.xlSheetVisible, XLWorksheetVisibility.Visible,
                                    If(value = XlSheetVisibility.xlSheetVeryHidden, XLWorksheetVisibility.VeryHidden, XLWorksheetVisibility.Hidden))
                 If value <> XlSheetVisibility.xlSheetVisible AndAlso Book.ActiveXl Is Xl Then
-                    Book.ActiveXl = Book.Xl.Worksheets.FirstOrDefault(Function(w) w.Visibility = XLWorksheetVisibility.Visible)
+                    Book.ActiveXl = Book.Xl.Worksheets.OrderBy(Function(w) w.Position).FirstOrDefault(Function(w) w.Visibility = XLWorksheetVisibility.Visible)
                 End If
             End Set
         End Property
