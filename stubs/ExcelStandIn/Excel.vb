@@ -102,7 +102,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing) As Workbook
-            Dim wb = New Workbook(_app, New XLWorkbook(Filename), "")
+            Dim wb = New Workbook(_app, New XLWorkbook(IO.Path.GetFullPath(Filename)), "")
             wb.Locate(Filename)
             Return Track(wb)
         End Function
@@ -512,12 +512,20 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
+        ''' <summary>Whole rows take a row style, as Excel keeps them, rather than a style in each cell.</summary>
+        Private ReadOnly Property Style As IXLStyle
+            Get
+                If Xl.ColumnCount() = XLHelper.MaxColumnNumber Then Return Sheet.Xl.Rows(Row, LastRow).Style
+                Return Xl.Style
+            End Get
+        End Property
+
         Public Property WrapText As Object
             Get
                 Return Xl.FirstCell().Style.Alignment.WrapText
             End Get
             Set(value As Object)
-                Xl.Style.Alignment.WrapText = value
+                Style.Alignment.WrapText = value
             End Set
         End Property
 
@@ -532,13 +540,13 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Font As Font
             Get
-                Return New Font(Xl.Style.Font)
+                Return New Font(Style.Font)
             End Get
         End Property
 
         Public WriteOnly Property HorizontalAlignment As XlHAlign
             Set(value As XlHAlign)
-                Xl.Style.Alignment.Horizontal = If(value = XlHAlign.xlHAlignCenter, XLAlignmentHorizontalValues.Center,
+                Style.Alignment.Horizontal = If(value = XlHAlign.xlHAlignCenter, XLAlignmentHorizontalValues.Center,
                     If(value = XlHAlign.xlHAlignJustify, XLAlignmentHorizontalValues.Justify,
                     If(value = XlHAlign.xlHAlignLeft, XLAlignmentHorizontalValues.Left, XLAlignmentHorizontalValues.Right)))
             End Set
@@ -546,13 +554,13 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public WriteOnly Property VerticalAlignment As XlVAlign
             Set(value As XlVAlign)
-                Xl.Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
+                Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
             End Set
         End Property
 
         Public ReadOnly Property Interior As Interior
             Get
-                Return New Interior(Xl.Style.Fill)
+                Return New Interior(Style.Fill)
             End Get
         End Property
 
@@ -567,7 +575,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return Xl.FirstCell().Style.NumberFormat.Format
             End Get
             Set(value As Object)
-                Xl.Style.NumberFormat.Format = value
+                Style.NumberFormat.Format = value
             End Set
         End Property
     End Class
