@@ -21,9 +21,10 @@ Module Program
         Application.Run(window)
         While excel.Workbooks.Count > 0
             Dim wb = excel.Workbooks(1)
-            If wb.Path = "" Then wb.SaveAs(IO.Path.Combine(Environment.CurrentDirectory, wb.Name))
+            Dim added = wb.Path = ""
+            If added Then wb.SaveAs(IO.Path.Combine(Environment.CurrentDirectory, wb.Name))
             Console.WriteLine(IO.Path.Combine(wb.Path, wb.Name))
-            wb.Close(True)
+            wb.Close(Not added)
         End While
     End Sub
 End Module

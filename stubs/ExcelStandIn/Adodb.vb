@@ -51,7 +51,7 @@ Namespace ADODB
                 Next
                 _records.Add(record)
             Next
-            Dim field = _names.FindIndex(Function(n) n.Equals(If(distinct.Success, distinct.Groups(1), where.Groups(2)).Value, StringComparison.OrdinalIgnoreCase))
+            Dim field = FieldIndex(If(distinct.Success, distinct.Groups(1), where.Groups(2)).Value)
             If field < 0 Then Throw New ArgumentException("No field named in: " & Source)
             If where.Success Then
                 Dim text = where.Groups(3).Value.Replace("''", "'")
@@ -97,9 +97,14 @@ Namespace ADODB
 
         Default Public ReadOnly Property Item(Index As Object) As Field
             Get
-                Return New Field With {.Value = Current(_names.FindIndex(Function(n) n.Equals(CStr(Index), StringComparison.OrdinalIgnoreCase)))}
+                Return New Field With {.Value = Current(FieldIndex(CStr(Index)))}
             End Get
         End Property
+
+        ''' <summary>Field names are matched regardless of case, as ACE does; -1 when none fits.</summary>
+        Private Function FieldIndex(name As String) As Integer
+            Return _names.FindIndex(Function(n) n.Equals(name, StringComparison.OrdinalIgnoreCase))
+        End Function
     End Class
 
     Public Class Field

@@ -235,7 +235,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Range(Cell1 As Object) As Range
             Get
-                Return New Range(Me, Xl.Range(CStr(Cell1).ToUpperInvariant()))
+                Return Cells.Range(Cell1)
             End Get
         End Property
 
@@ -364,12 +364,12 @@ Namespace Microsoft.Office.Interop.Excel
             Set(value As Object)
                 Dim values = TryCast(value, Array)
                 If values Is Nothing Then
-                    Xl.Value = XLCellValue.FromObject(If(TypeOf value Is DBNull, Nothing, value))
+                    Xl.Value = ToCellValue(value)
                     Return
                 End If
                 For r = 0 To values.GetLength(0) - 1
                     For c = 0 To values.GetLength(1) - 1
-                        Xl.Cell(r + 1, c + 1).Value = XLCellValue.FromObject(values.GetValue(r + values.GetLowerBound(0), c + values.GetLowerBound(1)))
+                        Xl.Cell(r + 1, c + 1).Value = ToCellValue(values.GetValue(r + values.GetLowerBound(0), c + values.GetLowerBound(1)))
                     Next
                 Next
             End Set
@@ -482,7 +482,7 @@ Namespace Microsoft.Office.Interop.Excel
             Dim n = 0
             While Not records.EOF
                 For c = 0 To records.Current.Length - 1
-                    Xl.FirstCell().CellBelow(n).CellRight(c).Value = XLCellValue.FromObject(If(TypeOf records.Current(c) Is DBNull, Nothing, records.Current(c)))
+                    Xl.FirstCell().CellBelow(n).CellRight(c).Value = ToCellValue(records.Current(c))
                 Next
                 records.MoveNext()
                 n += 1
@@ -625,8 +625,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public WriteOnly Property LineStyle As Object
             Set(value As Object)
-                _xl.Style.Border.OutsideBorder = If(value = 1, XLBorderStyleValues.Thin, XLBorderStyleValues.None)
-                _xl.Style.Border.InsideBorder = If(value = 1, XLBorderStyleValues.Thin, XLBorderStyleValues.None)
+                _xl.Style.Border.OutsideBorder = Border.Thin(value)
+                _xl.Style.Border.InsideBorder = Border.Thin(value)
             End Set
         End Property
 
@@ -648,11 +648,15 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public WriteOnly Property LineStyle As Object
             Set(value As Object)
-                Dim style = If(value = 1, XLBorderStyleValues.Thin, XLBorderStyleValues.None)
-                If _index = XlBordersIndex.xlEdgeBottom Then _xl.LastRow().Style.Border.BottomBorder = style
-                If _index = XlBordersIndex.xlEdgeRight Then _xl.LastColumn().Style.Border.RightBorder = style
+                If _index = XlBordersIndex.xlEdgeBottom Then _xl.LastRow().Style.Border.BottomBorder = Thin(value)
+                If _index = XlBordersIndex.xlEdgeRight Then _xl.LastColumn().Style.Border.RightBorder = Thin(value)
             End Set
         End Property
+
+        ''' <summary>LineStyle 1 (xlContinuous) is a thin line; anything else draws none.</summary>
+        Friend Shared Function Thin(lineStyle As Object) As XLBorderStyleValues
+            Return If(lineStyle = 1, XLBorderStyleValues.Thin, XLBorderStyleValues.None)
+        End Function
     End Class
 
 End Namespace
@@ -665,5 +669,10 @@ Friend Module CellValues
         If value.IsBoolean Then Return value.GetBoolean()
         If value.IsDateTime Then Return value.GetDateTime()
         Return value.ToString()
+    End Function
+
+    ''' <summary>A value as ClosedXML keeps it: blank for Nothing and for a database Null.</summary>
+    Friend Function ToCellValue(value As Object) As XLCellValue
+        Return XLCellValue.FromObject(If(TypeOf value Is DBNull, Nothing, value))
     End Function
 End Module
