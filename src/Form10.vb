@@ -30,8 +30,9 @@ Public Class Form10
         rst = CreateObject("Adodb.Recordset")
         cnn.Open("Provider=microsoft.ace.oledb.12.0; data source=" & FILE1 & ";extended Properties='Excel 12.0;HDR=YES'")
 
-        ' Columns are addressed as F<n>, so picking a cell in column C gives EE = "F3".
-        EE = "F" & 列数
+        ' With HDR=YES a column is named by its row-1 heading, or F<n> when that cell is empty,
+        ' so picking a cell in column C under an empty C1 gives EE = "F3".
+        EE = IIf(WS.Cells(1, 列数).Value Is Nothing, "F" & 列数, WS.Cells(1, 列数).Value)
         Dim sql As String
         sql = "SELECT DISTINCT " & EE & " FROM [" & 表名 & "]"
         ' Cursor type 1 (keyset) is needed for recordcount to be filled in; a forward-only cursor
@@ -111,9 +112,10 @@ Public Class Form10
 
                 Globals.ThisAddIn.Application.ActiveWorkbook.SaveAs(路径 & "\" & code)
 
-                Globals.ThisAddIn.Application.Workbooks(code).Close(True)
+                wbk.Close(True)
             End If
 
         Next ik
+        Globals.ThisAddIn.Application.DisplayAlerts = True
     End Sub
 End Class

@@ -136,6 +136,7 @@ Public Class Form4
         ' JBQ works on ActiveWorkbook, which is still the workbook created above, so the bank
         ' sheets land in the same file.
         JBQ()
+        Globals.ThisAddIn.Application.DisplayAlerts = True
     End Sub
 
     '************************往来款询证函******************************
@@ -229,7 +230,7 @@ Public Class Form4
     ''' it.
     ''' </summary>
     Public Sub GetApp(ByVal key As Boolean)
-        Dim evApp As New Excel.Application
+        Dim evApp As Excel.Application = Globals.ThisAddIn.Application
         With Globals.ThisAddIn.Application
             .ScreenUpdating = key
             .DisplayAlerts = key

@@ -1,6 +1,8 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Public Class Form8
+    ' The full path of each listed file, in list order, across every pick.
+    Private FilePaths As New List(Of String)
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         OpenFileDialog1.Filter = "EXCEL文件(*.xls;*.xlsx)|*.xls;*.xlsx"
@@ -13,6 +15,7 @@ Public Class Form8
             j = OpenFileDialog1.FileNames.Length
             For i = 0 To j - 1
                 CheckedListBox1.Items.Add(OpenFileDialog1.SafeFileNames(i).ToString)
+                FilePaths.Add(OpenFileDialog1.FileNames(i))
             Next
         End If
     End Sub
@@ -59,8 +62,7 @@ Public Class Form8
         WksDestdydmb = WbDest.Worksheets("单位目录")
         For i = 0 To KK1 - 1
             If Me.CheckedListBox1.GetItemChecked(i) Then
-                ' This relies on list item i matching FileNames(i) of the latest dialog selection.
-                FILESOURCE = OpenFileDialog1.FileNames(i)
+                FILESOURCE = FilePaths(i)
                 FILET = Me.CheckedListBox1.Items.Item(i).ToString
                 Globals.ThisAddIn.Application.Workbooks.Open(FILESOURCE, 0)
                 For k = 0 To ii - 1

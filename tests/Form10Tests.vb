@@ -1,6 +1,7 @@
 Public Class Form10Tests
     Private ReadOnly folder As String = NewFolder()
     Private app As Excel.Application
+    Private heading As String
 
     ''' <summary>Starts on a saved merged sheet, header rows 1-6 and the names in column AD from
     ''' row 7, and picks a cell of column AD when Form10 asks.</summary>
@@ -10,6 +11,7 @@ Public Class Form10Tests
             Dim ws = wb.AddWorksheet("资产")
             ws.Cell("A1").Value = "资产评估明细表"
             ws.Cell("A6").Value = "序号"
+            If heading IsNot Nothing Then ws.Cell("AD1").Value = heading
             For r = 0 To names.Length - 1
                 ws.Cell(7 + r, 1).Value = r + 1
                 ws.Cell(7 + r, 30).Value = names(r)
@@ -46,6 +48,19 @@ Public Class Form10Tests
         End Using
         Assert.True(IO.File.Exists(IO.Path.Combine(folder, "上海.xlsx")))
         Assert.Equal(1, app.Workbooks.Count)
+        Assert.True(app.DisplayAlerts)
+    End Sub
+
+    <Fact>
+    Public Sub Button3SplitsByAColumnNamedByItsHeading()
+        heading = "单位"
+        Dim form = PickColumn("北京", "上海")
+        Assert.Equal({"上海", "北京"}, form.CheckedListBox1.Items.Cast(Of String)().OrderBy(Function(v) v, StringComparer.Ordinal))
+        form.Button2.PerformClick()
+        form.Button3.PerformClick()
+        Using wb As New XLWorkbook(IO.Path.Combine(folder, "上海.xlsx"))
+            Assert.Equal("上海", wb.Worksheet("资产").Cell("AD7").GetText())
+        End Using
     End Sub
 
     <Fact>

@@ -20,6 +20,7 @@ Public Class Form4Tests
         Dim wb = Track("往来款询证函发函统计表", {})
         Dim contacts = wb.Worksheets("往来款询证函发函统计表")
         Assert.Equal("甲公司", contacts.Range("A3").Value)
+        Assert.True(app.DisplayAlerts)
         Assert.Equal("科目名称", contacts.Range("B4").Value)
         Dim bank = wb.Worksheets("银行询证函统计表")
         Assert.Equal("银行借款账号", bank.Range("H4").Value)

@@ -46,6 +46,22 @@ Public Class MergeTests
     End Sub
 
     <Fact>
+    Public Sub Form8OpensTheCheckedFileOfAnEarlierPick()
+        Save("甲.xlsx", "资产")
+        Save("乙.xlsx", "资产")
+        Dim app = StartExcel(Save("合并.xlsx", "单位目录", "资产"))
+        Dim form = OpenFromRibbon(Of Form8)(Function(r) r.Button2)
+        PickFiles(form, """甲.xlsx""")
+        PickFiles(form, """乙.xlsx""")
+        form.CheckedListBox1.SetItemChecked(0, True)
+        form.Button4.PerformClick()
+        form.Button2.PerformClick()
+        Dim assets = app.ActiveWorkbook.Worksheets("资产")
+        Assert.Equal({"甲.xlsx资产7", "甲.xlsx资产8", Nothing}, {assets.Range("A7").Value, assets.Range("A8").Value, assets.Range("A9").Value})
+        Assert.Equal(1, app.Workbooks.Count)
+    End Sub
+
+    <Fact>
     Public Sub Form8StopsWhenFiveFilesAreListed()
         Save("甲.xlsx", "资产")
         Save("乙.xlsx", "资产")
