@@ -133,9 +133,9 @@ Public Class Form4
         End With
 
 
-        ' JBQ works on ActiveWorkbook, which is still the workbook created above, so the bank
-        ' sheets land in the same file.
-        JBQ()
+        ' BuildBankSheets works on ActiveWorkbook, which is still the workbook created above, so the
+        ' bank sheets land in the same file.
+        BuildBankSheets()
         Globals.ThisAddIn.Application.DisplayAlerts = True
     End Sub
 
@@ -144,33 +144,33 @@ Public Class Form4
         Dim i As Long, j As Long
         Dim MyVal(,) As Object
         Dim sht As Excel.Worksheet, rngPapersheet As Excel.Range
-        Dim r As Long, sta2Copy As Excel.Worksheet
+        Dim r As Long, shtTracking As Excel.Worksheet
         Dim shtPap As Excel.Worksheet
         Dim wb1 As Excel.Workbook
-        Dim EcelVersion As Integer, RowEnd As Integer
+        Dim ExcelVersion As Integer, RowEnd As Integer
         wb1 = Globals.ThisAddIn.Application.ActiveWorkbook
 
         shtPap = wb1.Worksheets("往来款询证函")
         ReDim MyVal(100, 100)
 
         ' Version is a string such as "16.0". The implicit conversion to Integer gives 16.
-        EcelVersion = Globals.ThisAddIn.Application.Version
+        ExcelVersion = Globals.ThisAddIn.Application.Version
         ' The template block copied per letter runs from row 1 to RowEnd, and its height depends
         ' on the Excel major version.
-        If EcelVersion = 16 Then
+        If ExcelVersion = 16 Then
             RowEnd = 42
         End If
-        If EcelVersion = 15 Then
+        If ExcelVersion = 15 Then
             RowEnd = 38
         End If
-        If EcelVersion = 14 Then
+        If ExcelVersion = 14 Then
             RowEnd = 37
         End If
         With shtPap
             rngPapersheet = .Range("a1:G" & RowEnd)
         End With
-        sta2Copy = wb1.Worksheets("往来款询证函发函统计表")
-        With sta2Copy
+        shtTracking = wb1.Worksheets("往来款询证函发函统计表")
+        With shtTracking
             ' End(3) is xlUp: it finds the last filled cell in column B. Below row 5 means there
             ' are no data rows, so the sub exits before any application settings change.
             j = .Range("b" & .Rows.Count).End(3).Row
@@ -180,9 +180,9 @@ Public Class Form4
             MyVal = .Range("a1:m" & j).Value
         End With
 
-        ' Turns off screen updating, alerts and events for the bulk copy. GetApp(True) at the end
-        ' turns them back on.
-        GetApp(False)
+        ' Turns off screen updating, alerts and events for the bulk copy. SetAppUpdating(True) at the
+        ' end turns them back on.
+        SetAppUpdating(False)
         shtPap.Visible = Excel.XlSheetVisibility.xlSheetVisible
         ' Copy with no destination puts the sheet into a new workbook and makes it active, so
         ' ActiveSheet below is that copy. The template is visible only for this call.
@@ -221,7 +221,7 @@ Public Class Form4
         ' 1.
         i = IIf(i > 1, i - 1, i)
         sht.PageSetup.PrintArea = "a1:g" & i
-        GetApp(True)
+        SetAppUpdating(True)
 
     End Sub
 
@@ -229,19 +229,18 @@ Public Class Form4
     ''' Sets screen updating, alerts and events together: False before bulk sheet work, True after
     ''' it.
     ''' </summary>
-    Public Sub GetApp(ByVal key As Boolean)
-        Dim evApp As Excel.Application = Globals.ThisAddIn.Application
+    Public Sub SetAppUpdating(ByVal enabled As Boolean)
         With Globals.ThisAddIn.Application
-            .ScreenUpdating = key
-            .DisplayAlerts = key
-            .EnableEvents = key
+            .ScreenUpdating = enabled
+            .DisplayAlerts = enabled
+            .EnableEvents = enabled
         End With
     End Sub
 
     ''' <summary>
     ''' Builds the bank tracking sheet and the hidden bank letter template in the active workbook.
     ''' </summary>
-    Private Sub JBQ()
+    Private Sub BuildBankSheets()
         '*********************************************银行统计表*********************************************************
         Dim wb As Excel.Workbook, sht As Excel.Worksheet, shtLetter As Excel.Worksheet
         Dim shtName As String
@@ -395,29 +394,29 @@ Public Class Form4
         Dim i As Long, j As Long
         Dim MyVal
         Dim sht As Excel.Worksheet, rngPapersheet As Excel.Range
-        Dim r As Long, sta2Copy As Excel.Worksheet
+        Dim r As Long, shtTracking As Excel.Worksheet
         Dim shtPap As Excel.Worksheet
         Dim wb1 As Excel.Workbook
-        Dim EcelVersion As Integer, RowEnd As Integer
+        Dim ExcelVersion As Integer, RowEnd As Integer
         wb1 = Globals.ThisAddIn.Application.ActiveWorkbook
 
         shtPap = wb1.Worksheets("银行款询证函")
 
-        EcelVersion = Globals.ThisAddIn.Application.Version
-        If EcelVersion = 16 Then
+        ExcelVersion = Globals.ThisAddIn.Application.Version
+        If ExcelVersion = 16 Then
             RowEnd = 46
         End If
-        If EcelVersion = 15 Then
+        If ExcelVersion = 15 Then
             RowEnd = 40
         End If
-        If EcelVersion = 14 Then
+        If ExcelVersion = 14 Then
             RowEnd = 40
         End If
         With shtPap
             rngPapersheet = .Range("a1:g" & RowEnd)
         End With
-        sta2Copy = wb1.Worksheets("银行询证函统计表")
-        With sta2Copy
+        shtTracking = wb1.Worksheets("银行询证函统计表")
+        With shtTracking
             ' The last filled cell in column C (account name) marks the last data row. Unlike
             ' Button2_Click, every row from 5 down gets a letter, with no column filter.
             j = .Range("C" & .Rows.Count).End(3).Row
@@ -425,7 +424,7 @@ Public Class Form4
             MyVal = .Range("a1:o" & j).Value
         End With
 
-        GetApp(False)
+        SetAppUpdating(False)
         shtPap.Visible = Excel.XlSheetVisibility.xlSheetVisible
         shtPap.Copy()
         shtPap.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
@@ -462,6 +461,6 @@ Public Class Form4
         ' Trims i back to the last row written, as in Button2_Click.
         If i > 1 Then i = i - 1
         sht.PageSetup.PrintArea = "a1:g" & i
-        GetApp(True)
+        SetAppUpdating(True)
     End Sub
 End Class
