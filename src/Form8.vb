@@ -14,7 +14,7 @@ Public Class Form8
             Dim j As Integer
             j = OpenFileDialog1.FileNames.Length
             For i = 0 To j - 1
-                CheckedListBox1.Items.Add(OpenFileDialog1.SafeFileNames(i).ToString)
+                CheckedListBox1.Items.Add(OpenFileDialog1.SafeFileNames(i))
                 FilePaths.Add(OpenFileDialog1.FileNames(i))
             Next
         End If
@@ -36,17 +36,17 @@ Public Class Form8
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         Dim WbDest As Excel.Workbook
         Dim i, j As Integer
-        Dim WksDestdydmb As Excel.Worksheet
-        Dim KK1, ii, k, l, ii1 As Integer
-        Dim FILESOURCE, FILET, Sheetname, path1 As String
-        Dim kkll(), iii(), hh(), j1() As Integer
-        ReDim hh(200)
-        ReDim kkll(200)
-        ReDim j1(200)
+        Dim WksDestUnitList As Excel.Worksheet
+        Dim fileCount, sheetCount, k, l, destRow As Integer
+        Dim FILESOURCE, FileName, Sheetname As String
+        Dim rowCount(), lastRow(), rowTotal(), firstRow() As Integer
+        ReDim rowTotal(200)
+        ReDim rowCount(200)
+        ReDim firstRow(200)
         For j = 0 To 200
-            hh(j) = 0
-            kkll(j) = 0
-            j1(j) = 0
+            rowTotal(j) = 0
+            rowCount(j) = 0
+            firstRow(j) = 0
         Next
         ' Stops when five or more files are listed, checked or not.
         If CheckedListBox1.Items.Count >= 5 Then
@@ -54,36 +54,35 @@ Public Class Form8
             Exit Sub
         End If
         WbDest = Globals.ThisAddIn.Application.ActiveWorkbook
-        KK1 = Me.CheckedListBox1.Items.Count
-        ii = Me.CheckedListBox2.Items.Count
-        ReDim iii(ii)
-        path1 = Globals.ThisAddIn.Application.ActiveWorkbook.Path
+        fileCount = Me.CheckedListBox1.Items.Count
+        sheetCount = Me.CheckedListBox2.Items.Count
+        ReDim lastRow(sheetCount)
         ' Throws unless the active workbook has a sheet named 单位目录.
-        WksDestdydmb = WbDest.Worksheets("单位目录")
-        For i = 0 To KK1 - 1
+        WksDestUnitList = WbDest.Worksheets("单位目录")
+        For i = 0 To fileCount - 1
             If Me.CheckedListBox1.GetItemChecked(i) Then
                 FILESOURCE = FilePaths(i)
-                FILET = Me.CheckedListBox1.Items.Item(i).ToString
+                FileName = Me.CheckedListBox1.Items.Item(i).ToString
                 Globals.ThisAddIn.Application.Workbooks.Open(FILESOURCE, 0)
-                For k = 0 To ii - 1
+                For k = 0 To sheetCount - 1
                     If Me.CheckedListBox2.GetItemChecked(k) Then
                         Sheetname = CheckedListBox2.Items(k)
-                        For l = 1 To Globals.ThisAddIn.Application.Workbooks(FILET).Sheets.Count
-                            If Globals.ThisAddIn.Application.Workbooks(FILET).Worksheets.Item(l).NAME = Sheetname Then
+                        For l = 1 To Globals.ThisAddIn.Application.Workbooks(FileName).Sheets.Count
+                            If Globals.ThisAddIn.Application.Workbooks(FileName).Worksheets.Item(l).NAME = Sheetname Then
                                 ' The last row is found by jumping up from row 50000 in column B,
                                 ' and rows 1 to 6 are headers.
-                                iii(k) = Globals.ThisAddIn.Application.Workbooks(FILET).Sheets(Sheetname).Cells(50000, 2).End(3).Row
-                                If iii(k) > 6 Then '因为合计和个计的公式部一致
-                                    ' hh(k) keeps the running row total per sheet so each file
-                                    ' stacks below the last. Example: a sheet ending at row 20
-                                    ' gives 14 rows copied to rows 7-20; a next file ending at row
-                                    ' 16 adds 10 rows to rows 21-30.
-                                    kkll(k) = iii(k) - 6
-                                    hh(k) = hh(k) + kkll(k)
-                                    j1(k) = hh(k) + 7 - kkll(k)
-                                    Globals.ThisAddIn.Application.Workbooks(FILET).Sheets(Sheetname).Range("A7:Y" & iii(k)).Copy(WbDest.Sheets(Sheetname).Range("A" & j1(k) & ":Y" & hh(k) + 6))
-                                    For ii1 = j1(k) To hh(k) + 6
-                                        WbDest.Sheets(Sheetname).Cells(ii1, 30) = FILET
+                                lastRow(k) = Globals.ThisAddIn.Application.Workbooks(FileName).Sheets(Sheetname).Cells(50000, 2).End(3).Row
+                                If lastRow(k) > 6 Then '因为合计和个计的公式部一致
+                                    ' rowTotal(k) keeps the running row total per sheet so each
+                                    ' file stacks below the last. Example: a sheet ending at row
+                                    ' 20 gives 14 rows copied to rows 7-20; a next file ending at
+                                    ' row 16 adds 10 rows to rows 21-30.
+                                    rowCount(k) = lastRow(k) - 6
+                                    rowTotal(k) = rowTotal(k) + rowCount(k)
+                                    firstRow(k) = rowTotal(k) + 7 - rowCount(k)
+                                    Globals.ThisAddIn.Application.Workbooks(FileName).Sheets(Sheetname).Range("A7:Y" & lastRow(k)).Copy(WbDest.Sheets(Sheetname).Range("A" & firstRow(k) & ":Y" & rowTotal(k) + 6))
+                                    For destRow = firstRow(k) To rowTotal(k) + 6
+                                        WbDest.Sheets(Sheetname).Cells(destRow, 30) = FileName
                                     Next
                                 End If
                             End If
@@ -94,7 +93,7 @@ Public Class Form8
 
                 Next
                 ' Saves the source workbook as it closes.
-                Globals.ThisAddIn.Application.Workbooks(FILET).Close(True)
+                Globals.ThisAddIn.Application.Workbooks(FileName).Close(True)
             End If
         Next
 
