@@ -8,26 +8,22 @@ Public Class Form9
     ''' to column 35 of each pasted row.
     ''' </summary>
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        Dim XLBOOK As Excel.Workbooks
         Dim WbDest As Excel.Workbook
-        Dim WkBDest1 As Excel.Worksheet
-        Dim xlsheets As Excel.Sheets
+        Dim WksMerged As Excel.Worksheet
         Dim Destsheetname As String
         Dim WksDest, WksSource As Excel.Worksheet
         Dim i, k, m As Integer
         Dim dataLastRow1, dataLastRow2 As Integer
         Dim Sht As String
-        XLBOOK = Globals.ThisAddIn.Application.Workbooks
         WbDest = Globals.ThisAddIn.Application.ActiveWorkbook
-        xlsheets = WbDest.Worksheets
         Destsheetname = "合表"
         For k = 1 To WbDest.Sheets.Count
             If WbDest.Worksheets.Item(k).NAME = Destsheetname Then
                 GoTo findout
             End If
         Next
-        WkBDest1 = WbDest.Worksheets.Add()
-        WkBDest1.Name = Destsheetname
+        WksMerged = WbDest.Worksheets.Add()
+        WksMerged.Name = Destsheetname
 findout:
         m = Me.CheckedListBox1.Items.Count
         For i = 0 To m - 1
@@ -42,7 +38,7 @@ findout:
             Dim j As Integer
             If CheckedListBox1.GetItemChecked(i) Then
                 WksSource.Rows(1 & ":" & dataLastRow1).COPY
-                WksDest.Rows(CStr(dataLastRow2 + 1) & ":" & CStr(dataLastRow1 + dataLastRow2)).PasteSpecial(Excel.XlPasteType.xlPasteAll)
+                WksDest.Rows(dataLastRow2 + 1 & ":" & dataLastRow1 + dataLastRow2).PasteSpecial(Excel.XlPasteType.xlPasteAll)
                 For j = dataLastRow2 + 1 To (dataLastRow1 + dataLastRow2)
                     WksDest.Cells(j, 35) = Sht
                 Next
